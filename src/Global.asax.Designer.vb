@@ -1,0 +1,6 @@
+Partial Public Class [Global]
+
+    Private Sub InitializeComponent()
+    End Sub
+
+End Class
