@@ -1,6 +1,3 @@
-Imports System.Web.UI.WebControls.TextBox
-Imports BlogControl.Blog_DT
-
 Public Class BlogClient_DT
 	Inherits System.Web.UI.Page
 
