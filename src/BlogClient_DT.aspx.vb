@@ -19,7 +19,7 @@ Public Class BlogClient_DT
 		'Set the mode of this blog control
 		'to either Add (when directed with the proper QueryString)
 		'or Edit (when first loaded to allow user to change an existing entry.
-		If CStr(Request.QueryString("mode")) = "add" Then
+		If Request.QueryString("mode") = "add" Then
 			Me.Blog_DT1.Mode = BlogControl.BlogMode.Add
 			' Both links hide in Add mode and show otherwise, so they change as a pair.
 			Link1.Visible = False

@@ -29,7 +29,7 @@ Public Class WebForm1
         'Set the mode of this blog control
         'to either Add (when directed with the proper QueryString)
         'or Display (when first loaded to allow user to change an existing entry.
-        If CStr(Request.QueryString("mode")) = "add" Then
+        If Request.QueryString("mode") = "add" Then
             ' Mode is given as text here rather than an enum, so a misspelt value is not caught
             ' when compiling.
             Me.Blog1.Mode = "Add"
